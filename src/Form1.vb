@@ -569,10 +569,9 @@ Public Class Form1
 
     End Sub
 
-    Private Async Function DownloadInstallerAsync() As Task
+    Private Async Function DownloadInstallerAsync(Optional ByVal url As String = "https://downloads.example/logiciel-avocats/download/UpdateV1.cab") As Task
 
         Dim client As New HttpClient()
-        Dim url As String = "https://downloads.example/logiciel-avocats/download/UpdateV1.cab"
         Dim destinationPath As String = "C:\melroNor\UpdateV1.cab"
 
         Try
@@ -632,7 +631,7 @@ Public Class Form1
 
         If Not lVersionInfo.CabPath Like "*/" Then lVersionInfo.CabPath &= "/"
 
-        Await DownloadInstallerAsync()
+        Await DownloadInstallerAsync(lVersionInfo.CabPath & lVersionInfo.CabFileName)
 
         l_ThreadFinished = True
 
