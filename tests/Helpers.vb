@@ -49,7 +49,7 @@ Module Helpers
         Exec(AdminConnection, "CREATE DATABASE IF NOT EXISTS " & CabinetBase, "DELETE FROM Dossiers WHERE NumeroDossier = 'T001'",
              "INSERT INTO Dossiers (Nom, NumeroDossier, ChampPerso1, ChampPerso2, ChampPerso3, ChampPerso6) VALUES ('Cabinet test', 'T001', '127.0.0.1', 'melroNor', 'melroNor-admin', '" & CabinetBase & "')",
              "DELETE FROM Install_Log")
-        Exec(CabinetConnection, schema.Split(";"c))
+        Exec(CabinetConnection, schema.Split(";"c).Where(Function(s) s.Trim() <> "").ToArray())
         Exec(CabinetConnection, "DELETE FROM Collaborateurs", "DELETE FROM Parameters",
              "INSERT INTO Collaborateurs VALUES ('jdupont', 'secret', '" & Actif & "')",
              "INSERT INTO Parameters VALUES ('Licence', 'pas une clé')")
