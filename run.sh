@@ -46,7 +46,9 @@ case "${1:-}" in
     database
     display
     mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe" \
-      tests/bin/Debug/net48/talriTec.Tests.dll -parallel none -noshadow
+      tests/bin/Debug/net48/talriTec.Tests.dll -parallel none -noshadow | tee tests/bin/xunit.log
+    # xunit's "Total: N, Errors: N, Failed: N, Skipped: N" as a plain closing line.
+    tr -d , < tests/bin/xunit.log | awk '$2 == "Total:" { print $3-$5-$7-$9 " passed, " $5+$7 " failed, " $9 " skipped" }'
     ;;
   start)
     dotnet build stubs/Services/WebServices.vbproj -nologo -v q
