@@ -102,10 +102,28 @@ Public Class FormTests
         Assert.Equal(1, clicks)
         Assert.Equal(1, rightClicks)
 
+        ' Space, once the button has the focus (or the pointer).
+        CallPrivate(b, "OnMouseEnter", EventArgs.Empty)
+        CallPrivate(b, "OnKeyDown", New KeyEventArgs(Keys.Space))
+        CallPrivate(b, "OnKeyUp", New KeyEventArgs(Keys.Space))
+        Assert.Equal(2, clicks)
+
         b.zEnabled = False
         click(10)
         b.FireClick()
-        Assert.Equal(1, clicks)
+        Assert.Equal(2, clicks)
+    End Sub
+
+    <Fact>
+    Public Sub TheBorderlessWindowComesToTheFrontAndIsDragged()
+        Dim f As Form1 = OpenForm()
+
+        ' Through the user32 calls of modMessage, which must be found and must not throw.
+        CallPrivate(f, "OnActivated", EventArgs.Empty)
+        CallPrivate(f, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 50, 0))
+
+        Assert.True(f.Visible)
+        f.Dispose()
     End Sub
 
     <Fact>
