@@ -34,7 +34,9 @@ database() {
 
 display() {
   if [ -z "${DISPLAY:-}" ]; then
-    [ -e /tmp/.X99-lock ] || { Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 & sleep 2; }
+    # An Xvfb already on :99 makes this one exit, and is used.
+    Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &
+    sleep 2
     export DISPLAY=:99
   fi
 }
