@@ -50,7 +50,7 @@ Public Class StepsTests
     End Sub
 
     <Fact>
-    Public Sub TheDownloadWritesTheCabThatCheckNewVersionNames()
+    Public Sub DownloadFileWritesTheServedCabUnlessTheMaintenanceHasExpired()
         StartServices()
         For Each old As String In Directory.GetFiles(CabFolder)
             File.Delete(old)
@@ -58,13 +58,28 @@ Public Class StepsTests
         MakeZip(Path.Combine(CabFolder, "melroNor-2.0.cab"), "melroNor.exe")
         Dim f As New Form1
         f.PrepareDossier()
+        ' As btOK_zClick runs it: on a worker thread, the window waiting for l_ThreadFinished.
+        Dim download As Action =
+            Sub()
+                SetField(f, "l_ThreadFinished", False)
+                Call New Threading.Thread(Sub() CallPrivate(f, "DownloadFile")).Start()
+                Dim limit As Date = Now.AddSeconds(30)
+                Do Until GetField(f, "l_ThreadFinished") OrElse Now > limit
+                    Application.DoEvents()
+                Loop
+                Assert.True(GetField(f, "l_ThreadFinished"), "DownloadFile has not finished (a failed download waits on its message box)")
+            End Sub
 
-        Dim v As DrasarixSolutionUpdaterWS.VersionInfo = New DrasarixSolutionUpdaterWS.Service().CheckNewVersion("1.0.0.0")
-        Assert.Equal("melroNor-2.0.cab", v.CabFileName)
-        ' On a worker thread, as DownloadFile runs: no UI synchronization context to wait on.
-        Task.Run(Function() CType(CallPrivate(f, "DownloadInstallerAsync", v.CabPath & "/" & v.CabFileName), Task)).Wait()
-
+        SetField(f, "l_DateLicence", Today.AddYears(1).ToString("yyyyMMdd"))
+        download()
+        Assert.Equal("", GetField(f, "l_ThreadMessage"))
         Assert.Equal(File.ReadAllBytes(Path.Combine(CabFolder, "melroNor-2.0.cab")), File.ReadAllBytes(Cab))
+
+        File.Delete(Cab)
+        SetField(f, "l_DateLicence", "20200101")
+        download()
+        Assert.StartsWith("Votre maintenance melroNor a expirée depuis le ", GetField(f, "l_ThreadMessage"))
+        Assert.False(File.Exists(Cab))
     End Sub
 
     <Fact>
