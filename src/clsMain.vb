@@ -66,7 +66,7 @@ Public Class clsMain
             cmd.Transaction = cb
             ' A trailing Chr(1) leaves an empty last piece, which is dropped so the query before
             ' it is still used. An empty CmdSQL gives Max = -1, so the loop never runs and the
-            ' function returns False.
+            ' function closes the connection and returns False.
             If Trim("" & sReq(UBound(sReq))) = "" Then
                 Max = UBound(sReq) - 1
             Else
@@ -89,7 +89,8 @@ Public Class clsMain
                     End If
                 Next
             Catch ex As Exception
-                If Max > 0 Then
+                ' Only a failure before the commit has statements left to roll back.
+                If k < Max Then
                     cb.Rollback()
                 End If
                 CnxBDD.Close()
@@ -97,6 +98,7 @@ Public Class clsMain
                 ParseBDDErr(Err.Number)
                 Return False
             End Try
+            CnxBDD.Close()
 
         End If
         Return False

@@ -68,7 +68,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub GetDataSetRunsTheStatementsThenFillsTableFromTheLast()
+    Public Sub GetDataSetRunsTheStatementsThenFillsTableFromTheLastOrGivesItsError()
         Dim ds As DataSet = Nothing
         Dim value As String = "l'acte [1] C:\melroNor"
         Dim x As New clsMain(CabinetConnection)
@@ -77,6 +77,11 @@ Public Class DataTests
                                        "SELECT Valeur FROM [Parameters] WHERE [Param] = 'Essai'" & Chr(1), ds))
 
         Assert.Equal(value, Assert.Single(ds.Tables("Table").Rows)(0))
+
+        ' The statements are committed before the query, so they stay when the query fails.
+        Assert.False(clsMain.GetDataSet("INSERT INTO Parameters VALUES ('Garde', '1')" & Chr(1) & "SELECT * FROM Nulle_Part", ds))
+        Assert.Contains("Nulle_Part", clsMain.BDDErrMessage)
+        Assert.Single(Rows(CabinetConnection, "SELECT * FROM Parameters WHERE Param = 'Garde'"))
     End Sub
 
     <Fact>
