@@ -566,6 +566,8 @@ Public Class Form1
         Dim x As Single = Me.Width - e.Graphics.MeasureString(Application.ProductVersion.ToString, drawFont).Width - 3
 
         e.Graphics.DrawString(Application.ProductVersion.ToString, drawFont, drawBrush, x, y)
+        drawFont.Dispose()
+        drawBrush.Dispose()
 
     End Sub
 
@@ -584,8 +586,9 @@ Public Class Form1
                 End Using
             End Using
         Catch ex As Exception
-            MessageBox.Show("Le téléchargement de melroNor a échoué : " & ex.Message)
+            l_ThreadMessage = "Le téléchargement de melroNor a échoué : " & ex.Message
         End Try
+        client.Dispose()
 
     End Function
 

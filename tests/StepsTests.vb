@@ -50,7 +50,7 @@ Public Class StepsTests
     End Sub
 
     <Fact>
-    Public Sub DownloadFileWritesTheServedCabUnlessTheMaintenanceHasExpired()
+    Public Sub DownloadFileWritesTheServedCabOrGivesItsMessage()
         StartServices()
         For Each old As String In Directory.GetFiles(CabFolder)
             File.Delete(old)
@@ -67,7 +67,7 @@ Public Class StepsTests
                 Do Until GetField(f, "l_ThreadFinished") OrElse Now > limit
                     Application.DoEvents()
                 Loop
-                Assert.True(GetField(f, "l_ThreadFinished"), "DownloadFile has not finished (a failed download waits on its message box)")
+                Assert.True(GetField(f, "l_ThreadFinished"), "DownloadFile has not finished")
             End Sub
 
         SetField(f, "l_DateLicence", Today.AddYears(1).ToString("yyyyMMdd"))
@@ -80,6 +80,12 @@ Public Class StepsTests
         download()
         Assert.StartsWith("Votre maintenance melroNor a expirée depuis le ", GetField(f, "l_ThreadMessage"))
         Assert.False(File.Exists(Cab))
+
+        ' A folder in the way of the cab makes the download fail.
+        Directory.CreateDirectory(Cab)
+        SetField(f, "l_DateLicence", Today.AddYears(1).ToString("yyyyMMdd"))
+        download()
+        Assert.StartsWith("Le téléchargement de melroNor a échoué : ", GetField(f, "l_ThreadMessage"))
     End Sub
 
     <Fact>
