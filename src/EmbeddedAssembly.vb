@@ -81,7 +81,7 @@ Public Class EmbeddedAssembly
       Catch ex As Exception
          ' Errors are only logged, so a failed assembly stays out of the dictionary and Get
          ' returns Nothing for it.
-         Console.WriteLine("Error loading resource {0} ({1}).", FileName, ResourceString)
+         Console.WriteLine("Error loading resource {0} ({1}): {2}", FileName, ResourceString, ex.Message)
       End Try
    End Sub
 

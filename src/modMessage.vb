@@ -147,6 +147,8 @@ Module modMessage
         ' The fill is drawn before the outline so the pen stays visible on top.
         gfx.FillPath(hue, gp)
         gfx.DrawPath(DrawPen, gp)
+        hue.Dispose()
+        gp.Dispose()
     End Sub ' DrawRoundedRectangle
 
 

@@ -285,6 +285,8 @@ Imports System.Drawing.Imaging
         mcBorderPenF.Dispose()
         mcBorderPen.Dispose()
         mcTextBrush.Dispose()
+        mcDivideA.Dispose()
+        mcAttributes.Dispose()
 
     End Sub
 
