@@ -123,19 +123,17 @@ Public Class clsMain
                     tableName = ""
                     sqlString = ""
                     Try
-                        ' Each piece is "first field Chr(9) second field". The first field is
-                        ' passed to the adapter as the SQL and the second names the DataSet table.
-                        ' A piece without a tab, or with either field empty, is skipped without
-                        ' error.
+                        ' Each piece is "SQL Chr(9) table name". A piece without a tab, or with
+                        ' either field empty, is skipped without error.
                         cSplit = Split(sReq(i), Chr(9))
-                        tableName = cSplit(0)
-                        sqlString = cSplit(1)
+                        sqlString = cSplit(0)
+                        tableName = cSplit(1)
                     Catch ex As Exception
                     End Try
-                    If tableName <> "" And sqlString <> "" Then
+                    If sqlString <> "" And tableName <> "" Then
                         Dim co As OleDbDataAdapter
-                        co = New OleDbDataAdapter(tableName, CnxBDD)
-                        co.Fill(ds, sqlString)
+                        co = New OleDbDataAdapter(sqlString, CnxBDD)
+                        co.Fill(ds, tableName)
                     End If
                 Next
                 CnxBDD.Close()
