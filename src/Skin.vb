@@ -106,7 +106,7 @@ Public Class Skin
     ''' <summary>
     ''' Flash1 to Flash3 are Flash with alpha 120, 60 and 20 out of 255, about 47%, 24% and 8%
     ''' opacity. These start values match the default Flash, and after that they are rebuilt only by
-    ''' UpdateFhashColors.
+    ''' UpdateFlashColors.
     ''' </summary>
     Private m_Flash1 As System.Drawing.Pen = New System.Drawing.Pen(Color.FromArgb(120, 0, 255, 0))
     Private m_Flash2 As System.Drawing.Pen = New System.Drawing.Pen(Color.FromArgb(60, 0, 255, 0))
@@ -538,7 +538,7 @@ Public Class Skin
             ' The new pen is stored before the derived pens are rebuilt, so a Nothing value is
             ' kept and the rebuild then throws.
             m_Flash = Value
-            UpdateFhashColors()
+            UpdateFlashColors()
         End Set
     End Property
     ''' <summary>
@@ -547,14 +547,14 @@ Public Class Skin
     ''' 0, 0) gives Flash1 = (120, 255, 0, 0), Flash2 = (60, 255, 0, 0) and Flash3 = (20, 255, 0,
     ''' 0).
     ''' </summary>
-    Public Sub UpdateFhashColors()
+    Public Sub UpdateFlashColors()
         m_Flash1 = New System.Drawing.Pen(Color.FromArgb(120, m_Flash.Color.R, m_Flash.Color.G, m_Flash.Color.B))
         m_Flash2 = New System.Drawing.Pen(Color.FromArgb(60, m_Flash.Color.R, m_Flash.Color.G, m_Flash.Color.B))
         m_Flash3 = New System.Drawing.Pen(Color.FromArgb(20, m_Flash.Color.R, m_Flash.Color.G, m_Flash.Color.B))
     End Sub
 
     ''' <summary>
-    ''' No setter, because these follow Flash and change only through UpdateFhashColors.
+    ''' No setter, because these follow Flash and change only through UpdateFlashColors.
     ''' </summary>
     Public ReadOnly Property Flash1() As System.Drawing.Pen
         Get
