@@ -563,9 +563,9 @@ Public Class Form1
 
         ' Create point for upper-left corner of drawing.
         Dim y As Single = 4
-        Dim x As Single = Me.Width - e.Graphics.MeasureString(Application.ProductVersion.ToString, drawFont).Width - 3
+        Dim x As Single = Me.Width - e.Graphics.MeasureString(Application.ProductVersion, drawFont).Width - 3
 
-        e.Graphics.DrawString(Application.ProductVersion.ToString, drawFont, drawBrush, x, y)
+        e.Graphics.DrawString(Application.ProductVersion, drawFont, drawBrush, x, y)
         drawFont.Dispose()
         drawBrush.Dispose()
 

@@ -200,13 +200,13 @@ Module modMessage
 
     End Function
 
-    Public GradientColorMessage1 As Color = System.Drawing.Color.FromArgb(CType(CType(216, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(216, Byte), Integer))
-    Public GradientColorMessage2 As Color = System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(170, Byte), Integer))
+    Public GradientColorMessage1 As Color = System.Drawing.Color.FromArgb(216, 250, 216)
+    Public GradientColorMessage2 As Color = System.Drawing.Color.FromArgb(170, 240, 170)
     Public MessageFont As Font = New System.Drawing.Font("Verdana", 9.0!, FontStyle.Regular)
-    Public MessagePen As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer)))
-    Public MessagePen1 As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(160, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(160, Byte), Integer)))
-    Public MessagePen2 As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(220, Byte), Integer), CType(CType(100, Byte), Integer)))
-    Public MessagePen3 As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(50, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(50, Byte), Integer)))
+    Public MessagePen As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(64, 64, 64))
+    Public MessagePen1 As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 160, 240, 160))
+    Public MessagePen2 As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 100, 220, 100))
+    Public MessagePen3 As Pen = New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 50, 200, 50))
 
     Public P1 As PointF = New PointF(0.0, 0.0)
     Public P2 As PointF = New PointF(20.0, 0.0)
