@@ -191,8 +191,6 @@ Imports System.Drawing.Imaging
                 ' The strip is highlighted only while the pointer is over it.
                 mcDivideA.Color = mcBackG
                 e.Graphics.FillRectangle(mcDivideA, Me.Width - 24, 1, 22, Me.Height - 3)
-            Else
-
             End If
 
             mcBorderPenF.Color = mcBorderPen.Color
@@ -409,7 +407,7 @@ Imports System.Drawing.Imaging
         If e.KeyCode = Keys.Space And m_zHasFocus Then
             If m_zEnabled Then
                 ' A click is raised only if KeyDown or a mouse press set m_zHot first. Space
-                ' always raises zClick.
+                ' raises zClick, never zRightClick.
                 If m_zHot Then
                     e.Handled = True
                     m_zHot = False
